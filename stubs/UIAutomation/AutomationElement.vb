@@ -6,7 +6,7 @@ Namespace System.Windows.Automation
         Public Shared ReadOnly ControlTypeProperty As New AutomationProperty()
         Public Shared ReadOnly AutomationIdProperty As New AutomationProperty()
 
-        ' Nothing for the root. mIndex is -2 for the control itself, -1 for a combo box's list and
+        ' Control is Nothing for the root. Index is -2 for the control itself, -1 for a combo box's list and
         ' the item's index for an item of a list or combo box.
         Friend ReadOnly Control As Control
         Friend ReadOnly Index As Integer
