@@ -57,31 +57,39 @@ Public Class errorWindowKillerForm
         ' Application.DoEvents, which could otherwise let another Tick run inside this one.
         t.Enabled = False
         Me.Cursor = Cursors.WaitCursor
-        Dim autoMain As AutomationElement = UAgetRevitSubWindow(mSubWinName)
-        If autoMain IsNot Nothing Then
-            For i = 0 To grpTitles.GetUpperBound(0)
-                Dim autoGrp As AutomationElement = UAfindAutoElementbyName(autoMain, ControlType.Group, grpTitles(i))
-                If autoGrp IsNot Nothing Then
-                    ' The button is searched across the whole sub window, not inside the group;
-                    ' the group only decides which button name to look for. The match is a
-                    ' case-insensitive substring, so "OK" matches any invokable button whose name
-                    ' contains "ok".
-                    Dim autoBtn As AutomationElement = UAfindAutoElementbyName(autoMain, ControlType.Button, cmdNames(i))
-                    If autoBtn IsNot Nothing Then
-                        tblog.AppendText("Pressing Button: " & cmdNames(i) & vbCrLf & vbCrLf)
-                        tblog.ScrollToCaret()
-                        UApressButton(autoBtn)
-                        Exit For
-                    End If
+        ' A click on cmdEnable during the scan's DoEvents changes its text; the timer then stays as
+        ' that click left it.
+        Dim buttonText As String = cmdEnable.Text
+        Try
+            Dim autoMain As AutomationElement = UAgetRevitSubWindow(mSubWinName)
+            If autoMain IsNot Nothing Then
+                For i = 0 To grpTitles.GetUpperBound(0)
+                    Dim autoGrp As AutomationElement = UAfindAutoElementbyName(autoMain, ControlType.Group, grpTitles(i))
+                    If autoGrp IsNot Nothing Then
+                        ' The button is searched across the whole sub window, not inside the group;
+                        ' the group only decides which button name to look for. The match is a
+                        ' case-insensitive substring, so "OK" matches any invokable button whose name
+                        ' contains "ok".
+                        Dim autoBtn As AutomationElement = UAfindAutoElementbyName(autoMain, ControlType.Button, cmdNames(i))
+                        If autoBtn IsNot Nothing Then
+                            tblog.AppendText("Pressing Button: " & cmdNames(i) & vbCrLf & vbCrLf)
+                            tblog.ScrollToCaret()
+                            UApressButton(autoBtn)
+                            Exit For
+                        End If
 
-                End If
-            Next
-            'Available: Buttons Cancel, OK
-        End If
-        ' Re-enabling restarts the countdown, so the next scan starts one full interval after this
-        ' scan ends, not after it began.
-        t.Enabled = True
-        Me.Cursor = Cursors.Default
+                    End If
+                Next
+                'Available: Buttons Cancel, OK
+            End If
+        Catch ex As Exception
+            ' An element that closes during the scan throws. The next tick scans again.
+        Finally
+            ' Re-enabling restarts the countdown, so the next scan starts one full interval after this
+            ' scan ends, not after it began.
+            If cmdEnable.Text = buttonText Then t.Enabled = True
+            Me.Cursor = Cursors.Default
+        End Try
     End Sub
 
 
@@ -159,9 +167,11 @@ Public Class errorWindowKillerForm
             Dim allelems As System.Windows.Automation.AutomationElementCollection = Nothing
             Try
                 ' FindAll over every descendant can throw if the window closes during the scan.
-                ' allelems then stays Nothing and the function returns Nothing.
+                ' allelems then stays Nothing, the function returns Nothing and the window is
+                ' forgotten, so the next tick looks for it again.
                 allelems = revitWindow.FindAll(TreeScope.Descendants, Condition.TrueCondition)
             Catch ex As Exception
+                revitWindow = Nothing
 
             End Try
             If allelems IsNot Nothing Then
@@ -678,10 +688,10 @@ Public Class errorWindowKillerForm
         Do
             buttons = pnArutils.FindAll(TreeScope.Subtree, searchCondition)
             cc = cc + 1
-            If buttons Is Nothing And cc < 50 Then
+            If buttons.Count = 0 And cc < 50 Then
                 System.Threading.Thread.Sleep(1000)
             End If
-        Loop While buttons Is Nothing And cc < 50
+        Loop While buttons.Count = 0 And cc < 50
 
         If Not buttons Is Nothing Then
             Try

@@ -71,6 +71,29 @@ Public Class DialogJobTests
     End Sub
 
     <Fact>
+    Public Sub DisableClickedDuringAScanStaysDisabled()
+        killer.Interval(1)
+        Dim button As Button = killer.Controls("cmdEnable")
+        AddHandler killer.Controls("tblog").TextChanged, Sub() If button.Text = "Disable" Then button.PerformClick()
+        Dim first As RevitDialog = Raise("Warning", "Level is not used.")
+        killer.timertick(Nothing, Nothing)
+        Assert.True(Until(Function() first.IsDisposed))
+        Dim dialog As RevitDialog = Raise("Warning", "Grid is not used.")
+        Assert.False(Until(Function() dialog.IsDisposed, 2500))
+    End Sub
+
+    <Fact>
+    Public Sub DialogClosedDuringAScanLeavesCheckingOn()
+        killer.Interval(1)
+        Dim first As RevitDialog = Raise("Warning", "Level is not used.")
+        AddHandler killer.Controls("tblog").TextChanged, Sub() If Not first.IsDisposed Then first.Close()
+        killer.timertick(Nothing, Nothing)
+        Assert.Equal(Cursors.Default, killer.Cursor)
+        Dim dialog As RevitDialog = Raise("Warning", "Grid is not used.")
+        Assert.True(Until(Function() dialog.IsDisposed, 2500))
+    End Sub
+
+    <Fact>
     Public Sub ResetFindsTheRevitWindowAgain()
         killer.timertick(Nothing, Nothing)
         Assert.NotNull(errorWindowKillerForm.revitWindow)

@@ -43,6 +43,20 @@ Public Class PublicCallsTests
     End Sub
 
     <Fact>
+    Public Sub SamplePressButtonWaitsForTheButtonToAppear()
+        Dim revit As RevitMainWindow = Open(New RevitMainWindow())
+        Dim sheets As Control = revit.Controls(0).Controls(0).Controls(1).Controls(1)
+        Threading.Tasks.Task.Delay(1500).ContinueWith(Sub(task) sheets.AccessibleName = "Publish Sheets")
+        Dim pressed As Boolean
+        Dim output As String = Printed(Sub()
+                                           pressed = errorWindowKillerForm.samplepressButton(RevitMainWindow.Title, "Publish Sheets")
+                                           Application.DoEvents()
+                                       End Sub)
+        Assert.True(pressed)
+        Assert.Equal("Ribbon button pressed: Export Sheets, file name: " & Environment.NewLine, output)
+    End Sub
+
+    <Fact>
     Public Sub SampleDrivesForm1()
         Dim form1 As Form1 = Open(New Form1())
         Dim killer As New errorWindowKillerForm()

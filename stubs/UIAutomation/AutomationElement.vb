@@ -84,7 +84,12 @@ Namespace System.Windows.Automation
             Return ControlType.Custom
         End Function
 
+        Private Sub CheckAvailable()
+            If Control IsNot Nothing AndAlso Control.IsDisposed Then Throw New ElementNotAvailableException()
+        End Sub
+
         Private Function GetPropertyValue(prop As AutomationProperty) As Object
+            CheckAvailable()
             If prop Is ControlTypeProperty Then Return GetControlType()
             If Control Is Nothing OrElse Index = -1 Then Return ""
             If prop Is AutomationIdProperty Then Return If(Index >= 0, "", Control.Name)
@@ -122,6 +127,7 @@ Namespace System.Windows.Automation
 
         ''' <summary>The elements within scope, in tree order.</summary>
         Private Function InScope(scope As TreeScope) As List(Of AutomationElement)
+            CheckAvailable()
             Dim found As New List(Of AutomationElement)
             If (scope And TreeScope.Element) <> 0 Then found.Add(Me)
             For Each child As AutomationElement In GetChildren()

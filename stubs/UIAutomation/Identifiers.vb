@@ -82,4 +82,9 @@ Namespace System.Windows.Automation
     Public Class ElementNotEnabledException
         Inherits InvalidOperationException
     End Class
+
+    ''' <summary>Thrown when an element's window or control has closed.</summary>
+    Public Class ElementNotAvailableException
+        Inherits InvalidOperationException
+    End Class
 End Namespace
