@@ -80,6 +80,7 @@ Public Class DialogJobTests
         Assert.True(Until(Function() first.IsDisposed))
         Dim dialog As RevitDialog = Raise("Warning", "Grid is not used.")
         Assert.False(Until(Function() dialog.IsDisposed, 2500))
+        dialog.Close()
     End Sub
 
     <Fact>
