@@ -45,6 +45,7 @@ Public Class PublicCallsTests
     <Fact>
     Public Sub SamplePressButtonWaitsForTheButtonToAppear()
         Dim revit As RevitMainWindow = Open(New RevitMainWindow())
+        ' The ribbon host, its ARUtils panel, the Export pulldown, then the Export Sheets button.
         Dim sheets As Control = revit.Controls(0).Controls(0).Controls(1).Controls(1)
         Threading.Tasks.Task.Delay(1500).ContinueWith(Sub(task) sheets.AccessibleName = "Publish Sheets")
         Dim pressed As Boolean
