@@ -17,7 +17,6 @@ Public Class errorWindowKillerForm
     Dim grpTitles(2) As String
     Dim cmdNames(2) As String
     Sub New()
-        Dim mSubWin As String = Nothing
         grpTitles(0) = "cannot be ignored"
         grpTitles(1) = "can be ignored"
         grpTitles(2) = "warning"
@@ -27,7 +26,6 @@ Public Class errorWindowKillerForm
         cmdNames(2) = "OK"
         ' This call is required by the designer.
         InitializeComponent()
-        mSubWinName = mSubWin
         ' NumericUpDown.Value is Decimal and Interval is in milliseconds. For example, the default
         ' of 5 gives 5000. The designer range of 1 to 30 seconds gives 1000 to 30000 ms.
         t.Interval = nsIntervalSecs.Value * 1000
@@ -214,7 +212,6 @@ Public Class errorWindowKillerForm
         ' text-bearing element such as a Document.
         Dim txtPattern As TextPattern = TryCast(ae.GetCurrentPattern(TextPattern.Pattern), TextPattern)
         ' GetText(-1) means no length limit, so the whole document text is returned.
-        Dim strtxt = txtPattern.DocumentRange.GetText(-1)
         Return txtPattern.DocumentRange.GetText(-1)
     End Function
 
@@ -525,10 +522,6 @@ Public Class errorWindowKillerForm
                 Return Nothing
             Else
                 For Each element As AutomationElement In foundElements
-                    Dim strtxt As String = element.Current.Name.ToLower
-                    If strtxt.Contains("thin") Then
-                        strtxt = ""
-                    End If
                     Dim OBJ As Object = Nothing
                     If element.TryGetCurrentPattern(TogglePattern.Pattern, OBJ) Then
                         If element.Current.Name.ToLower.Contains(partName.ToLower) Then
