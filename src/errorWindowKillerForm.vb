@@ -288,9 +288,9 @@ Public Class errorWindowKillerForm
             Try
 
                 Dim filenamecontrol As Condition = New PropertyCondition(AutomationElement.AutomationIdProperty, fileNameId)
-                Dim ptrn As AutomationElement = parentWindow.FindFirst(TreeScope.Descendants, filenamecontrol)
-                If ptrn IsNot Nothing Then
-                    Dim v As ValuePattern = TryCast(ptrn.GetCurrentPattern(ValuePattern.Pattern), ValuePattern)
+                Dim fnameTB As AutomationElement = parentWindow.FindFirst(TreeScope.Descendants, filenamecontrol)
+                If fnameTB IsNot Nothing Then
+                    Dim v As ValuePattern = TryCast(fnameTB.GetCurrentPattern(ValuePattern.Pattern), ValuePattern)
                     v.SetValue(fileName)
                 End If
                 Dim iPtrn As InvokePattern = TryCast(foundButton.GetCurrentPattern(InvokePattern.Pattern), InvokePattern)
