@@ -2,7 +2,7 @@ Imports errKiller
 Imports Form1StandIn
 Imports RevitStandIn
 
-''' <summary>Jobs 7 and 8: the public calls, on the Revit and form1 stand-ins, and the helpers they rest on.</summary>
+''' <summary>The public calls, on the Revit and form1 stand-ins, and the helpers they rest on.</summary>
 Public Class PublicCallsTests
     Implements IDisposable
     Private ReadOnly opened As New List(Of Form)

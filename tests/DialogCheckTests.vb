@@ -1,8 +1,8 @@
 Imports errKiller
 Imports RevitStandIn
 
-''' <summary>Jobs 2 to 6: errorWindowKillerForm, shown, against the Revit stand-in's main window.</summary>
-Public Class DialogJobTests
+''' <summary>The dialog checks: errorWindowKillerForm, shown, against the Revit stand-in's main window.</summary>
+Public Class DialogCheckTests
     Implements IDisposable
     Private revit As New RevitMainWindow()
     Private ReadOnly killer As errorWindowKillerForm
@@ -117,7 +117,7 @@ Public Class DialogJobTests
     End Sub
 End Class
 
-''' <summary>Job 1, the program's own start, and a tick with no Revit window.</summary>
+''' <summary>The program's own start, and a tick with no Revit window.</summary>
 Public Class NoRevitWindowTests
     Public Sub New()
         errorWindowKillerForm.revitWindow = Nothing
